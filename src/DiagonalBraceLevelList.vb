@@ -6,7 +6,7 @@
 Public Class DiagonalBraceLevelList
 #Region "Control Declarations"
     Public Event ChangeCompleted()
-    Private m_Levels As String
+    Private m_Levels As String = ""
 
 #End Region
 
@@ -31,7 +31,6 @@ Public Class DiagonalBraceLevelList
         ' While collapsed, the control stays behind its siblings. It is brought to the front only
         ' while the list is open, so the list can overlap them.
         Me.SendToBack()
-        m_Levels = ""
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)

@@ -51,10 +51,12 @@ Public Class LevelListTests
     <Fact>
     Public Sub MouseDownOpensAndClosesTheListAndEveryCloseRaisesChangeCompleted()
         Dim List = NewList(4)
+        List.Levels = "4,2"
         Using Form As New Form
             Form.Controls.Add(List)
             Form.Show()
             Application.DoEvents()
+            Assert.Equal("2,4", List.Levels)
             Dim Closes As Integer = 0
             AddHandler List.ChangeCompleted, Sub() Closes += 1
             Assert.False(List.ListVisible)
