@@ -12,7 +12,6 @@ Namespace AstSTEELAUTOMATIONLib
         kBeamClass
         kPlateClass
         kBoltClass
-        kWeldClass
     End Enum
 
     Public Enum eBeamEnd

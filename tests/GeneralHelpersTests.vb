@@ -76,18 +76,15 @@ Public Class GeneralHelpersTests
     <Fact>
     Public Sub DefaultsAreReadByClassAndNameOrByKey()
         OdbcUtils.Defaults((eClassType.kPlateClass, "Thickness")) = 12.5
-        OdbcUtils.Defaults((eClassType.kPlateClass, "Rows")) = 3
+        OdbcUtils.Defaults((eClassType.kPlateClass, "Hole_Rows")) = 3
         OdbcUtils.Defaults((eClassType.kPlateClass, "Grade")) = "S355"
         Assert.Equal(12.5, GeneralHelpers.GetDefaultDouble(eClassType.kPlateClass, "Thickness"))
-        Assert.Equal(3, GeneralHelpers.GetDefaultInteger(eClassType.kPlateClass, "Rows"))
+        Assert.Equal(3, GeneralHelpers.GetDefaultInteger(eClassType.kPlateClass, "Hole_Rows"))
         Assert.Equal("S355", GeneralHelpers.GetDefaultString(eClassType.kPlateClass, "Grade"))
-
-        OdbcUtils.Defaults((12, "Width")) = 120.5
-        OdbcUtils.Defaults((12, "Hole_Count")) = 4
-        OdbcUtils.Defaults((12, "Bolt_Grade")) = "8.8"
-        Assert.Equal(120.5, GeneralHelpers.GetDefaultDouble("C12_Width"))
-        Assert.Equal(4, GeneralHelpers.GetDefaultInteger("C12_Hole_Count"))
-        Assert.Equal("8.8", GeneralHelpers.GetDefaultString("C12_Bolt_Grade"))
+        ' The same rows by key: kPlateClass is class 1.
+        Assert.Equal(12.5, GeneralHelpers.GetDefaultDouble("C1_Thickness"))
+        Assert.Equal(3, GeneralHelpers.GetDefaultInteger("C1_Hole_Rows"))
+        Assert.Equal("S355", GeneralHelpers.GetDefaultString("C1_Grade"))
     End Sub
 
     <Theory>
