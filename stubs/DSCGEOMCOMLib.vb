@@ -2,13 +2,16 @@
 ' ASBaseLibrary calls.
 Namespace DSCGEOMCOMLib
 
-    Public Class Point3d
+    ''' <summary>
+    ''' The three values that a point and a vector both hold.
+    ''' </summary>
+    Public MustInherit Class Coordinates3d
         Public Property x As Double
         Public Property y As Double
         Public Property z As Double
 
         ''' <summary>
-        ''' Sets the three coordinates.
+        ''' Sets the three values.
         ''' </summary>
         Public Sub Create(ByVal x As Double, ByVal y As Double, ByVal z As Double)
             Me.x = x
@@ -17,19 +20,12 @@ Namespace DSCGEOMCOMLib
         End Sub
     End Class
 
-    Public Class Vector3d
-        Public Property x As Double
-        Public Property y As Double
-        Public Property z As Double
+    Public Class Point3d
+        Inherits Coordinates3d
+    End Class
 
-        ''' <summary>
-        ''' Sets the three components.
-        ''' </summary>
-        Public Sub Create(ByVal x As Double, ByVal y As Double, ByVal z As Double)
-            Me.x = x
-            Me.y = y
-            Me.z = z
-        End Sub
+    Public Class Vector3d
+        Inherits Coordinates3d
     End Class
 
     ''' <summary>
