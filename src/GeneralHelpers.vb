@@ -13,7 +13,6 @@ Public Class GeneralHelpers
     ''' </summary>
     Public Shared Function SelectMultipleObjects(ByRef pAstUI As AstSTEELAUTOMATIONLib.AstUI, ByRef SelectClassType As AstSTEELAUTOMATIONLib.eClassType, ByRef SelectObject As AstSTEELAUTOMATIONLib.AstObjectsArr, ByVal PromptNo As Integer, Optional ByVal ThrowException As Boolean = True) As AstSTEELAUTOMATIONLib.eUIErrorCodes
 
-        SelectMultipleObjects = Nothing
         Dim OutErrCode As AstSTEELAUTOMATIONLib.eUIErrorCodes
         ' The filter is cleared first so that classes accepted by an earlier pick do not widen
         ' this one.
@@ -25,7 +24,6 @@ Public Class GeneralHelpers
     End Function
 
     Public Shared Function SelectSingleObject(ByRef pAstUI As AstSTEELAUTOMATIONLib.AstUI, ByRef SelectClassType As AstSTEELAUTOMATIONLib.eClassType, ByRef SelectObject As AstSTEELAUTOMATIONLib.IAstObject, ByVal PromptNo As Integer, Optional ByVal ThrowException As Boolean = True) As AstSTEELAUTOMATIONLib.eUIErrorCodes
-        SelectSingleObject = Nothing
         Dim OutErrCode As AstSTEELAUTOMATIONLib.eUIErrorCodes
         pAstUI.ClearClassFilter()
         pAstUI.GetClassFilter.AppendAcceptedClass(SelectClassType)
@@ -38,7 +36,6 @@ Public Class GeneralHelpers
     ''' beamEnd receives the end of the beam that was picked.
     ''' </summary>
     Public Shared Function SelectSingleBeamWihtEnd(ByRef pAstUI As AstSTEELAUTOMATIONLib.AstUI, ByRef SelectClassType As AstSTEELAUTOMATIONLib.eClassType, ByRef SelectObject As AstSTEELAUTOMATIONLib.IAstObject, ByRef beamEnd As AstSTEELAUTOMATIONLib.eBeamEnd, ByVal PromptNo As Integer, Optional ByVal ThrowException As Boolean = True) As AstSTEELAUTOMATIONLib.eUIErrorCodes
-        SelectSingleBeamWihtEnd = Nothing
         Dim OutErrCode As AstSTEELAUTOMATIONLib.eUIErrorCodes
         pAstUI.ClearClassFilter()
         pAstUI.GetClassFilter.AppendAcceptedClass(SelectClassType)
@@ -51,7 +48,6 @@ Public Class GeneralHelpers
     ''' Objects of either class are accepted.
     ''' </summary>
     Public Shared Function SelectSingleObjectWithTwoFilter(ByRef pAstUI As AstSTEELAUTOMATIONLib.AstUI, ByRef SelectClassType1 As AstSTEELAUTOMATIONLib.eClassType, ByRef SelectClassType2 As AstSTEELAUTOMATIONLib.eClassType, ByRef SelectObject As AstSTEELAUTOMATIONLib.IAstObject, ByVal PromptNo As Integer, Optional ByVal ThrowException As Boolean = True) As AstSTEELAUTOMATIONLib.eUIErrorCodes
-        SelectSingleObjectWithTwoFilter = Nothing
         Dim OutErrCode As AstSTEELAUTOMATIONLib.eUIErrorCodes
         pAstUI.ClearClassFilter()
         pAstUI.GetClassFilter.AppendAcceptedClass(SelectClassType1)
@@ -65,7 +61,6 @@ Public Class GeneralHelpers
     ''' Objects of any of the three classes are accepted.
     ''' </summary>
     Public Shared Function SelectSingleObjectWithThreeFilter(ByRef pAstUI As AstSTEELAUTOMATIONLib.AstUI, ByRef SelectClassType1 As AstSTEELAUTOMATIONLib.eClassType, ByRef SelectClassType2 As AstSTEELAUTOMATIONLib.eClassType, ByRef SelectClassType3 As AstSTEELAUTOMATIONLib.eClassType, ByRef SelectObject As AstSTEELAUTOMATIONLib.IAstObject, ByVal PromptNo As Integer, Optional ByVal ThrowException As Boolean = True) As AstSTEELAUTOMATIONLib.eUIErrorCodes
-        SelectSingleObjectWithThreeFilter = Nothing
         Dim OutErrCode As AstSTEELAUTOMATIONLib.eUIErrorCodes
         pAstUI.ClearClassFilter()
         pAstUI.GetClassFilter.AppendAcceptedClass(SelectClassType1)
