@@ -73,7 +73,7 @@ Public Class DialogList
 
     Friend Sub Remove(ByRef vntIndexKey As Object)
         ' An index outside 1..Count raises an error at this lookup.
-        If Not (m_Collection.item(vntIndexKey) Is Nothing) Then
+        If Not (m_Collection.Item(vntIndexKey) Is Nothing) Then
             m_Collection.Remove(vntIndexKey)
         End If
     End Sub
